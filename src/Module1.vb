@@ -32,9 +32,17 @@ Module Module1
             If Not gobjConfig Is Nothing Then gobjConfig = Nothing
         Else
             Dim fMain As New frmMain
+            gfMain = fMain
             Application.Run(fMain)
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' False when aText holds any of the characters in aInvalidChars.
+    ''' </summary>
+    Public Function IsValidString(ByVal aText As String, ByVal aInvalidChars As String) As Boolean
+        Return aText.IndexOfAny(aInvalidChars.ToCharArray) < 0
+    End Function
 
 End Module

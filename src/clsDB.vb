@@ -399,7 +399,7 @@ Public Class clsDB
 
         If gintReportType = ReportType.AtomicParts Then
             frm.Text = "Atomic Parts Report"
-            Dim prt As New PartsReport
+            Dim prt As New AtomicRpt
             prt.SetDataSource(dsRezult.Tables("Parts"))
             frm.rvwRpt.ReportSource = prt
         Else
@@ -411,13 +411,13 @@ Public Class clsDB
             frm.rvwRpt.Zoom(1)
         End If
         If aPreview = True Then
-            Dim MultipleReports As Boolean = CBool(gobjConfig.Item("Other", "REPORTINNEWWINDOWS", "True"))
+            Dim MultipleReports As Boolean = CBool(gobjConfig.Value("Other", "REPORTINNEWWINDOWS", "True"))
             Dim formsQuantity As Integer
             If MultipleReports = True Then
                 ' With several windows allowed, the oldest previews are closed once
                 ' MAXCOUNTFRMREPORT is reached (default 4). Otherwise each preview replaces the
                 ' last one.
-                formsQuantity = CInt(gobjConfig.Item("Other", "MAXCOUNTFRMREPORT", "4"))
+                formsQuantity = CInt(gobjConfig.Value("Other", "MAXCOUNTFRMREPORT", "4"))
             Else : formsQuantity = 1
             End If
 
@@ -455,14 +455,14 @@ Public Class clsDB
 
         Dim cnStr As String
         Dim vPassword As String
-        Dim vServer As String = gobjConfig.Item("DB", "DBServer")
+        Dim vServer As String = gobjConfig.Value("DB", "DBServer")
         Dim vTC As String
-        Dim vUserID As String = gobjConfig.Item("DB", "UID")
-        vPassword = gobjConfig.Item("DB", "Password")
+        Dim vUserID As String = gobjConfig.Value("DB", "UID")
+        vPassword = gobjConfig.Value("DB", "Password")
 
         ' With Integrated Security true, SqlClient uses the Windows account and ignores User Id
         ' and Password.
-        If CBool(gobjConfig.Item("DB", "Trusted_Connection")) Then
+        If CBool(gobjConfig.Value("DB", "Trusted_Connection")) Then
             vTC = ";Integrated Security=true"
         Else : vTC = ""
         End If
