@@ -67,7 +67,7 @@ Public Class clsDB
             If astrFiltr <> "" Then
                 .Value = astrFiltr
             Else
-                .Value = TypeCode.DBNull
+                .Value = DBNull.Value
             End If
             .Direction = ParameterDirection.Input
         End With
