@@ -39,7 +39,11 @@ Public Class frmMain
         LoadProducts()
     End Sub
 
-    Private Sub lstProducts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstProducts.SelectedIndexChanged, btnFilterParts.Click
+    Private Sub lstProducts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstProducts.SelectedIndexChanged
+        LoadParts()
+    End Sub
+
+    Private Sub btnFilterParts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFilterParts.Click
         LoadParts()
     End Sub
 

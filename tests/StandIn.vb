@@ -46,7 +46,10 @@ Public Module StandIn
         Next
     End Sub
 
-    ''' <summary>Runs action, closing each message box it shows; returns each box's "caption: text".</summary>
+    ''' <summary>
+    ''' Runs action, closing each message box it shows; returns each box's "caption: text" (Mono's
+    ''' message box keeps its text in msgbox_text).
+    ''' </summary>
     Public Function MessageBoxesOf(ByVal action As Action) As List(Of String)
         Dim shown As New List(Of String)
         Dim timer As New Timer With {.Interval = 50}

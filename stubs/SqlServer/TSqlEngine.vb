@@ -26,8 +26,13 @@ End Class
 Public Class TSqlEngine
     Private Const Options As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
     Private ReadOnly cn As New SqliteConnection("Data Source=:memory:")
-    ' Each procedure's parameters in order, with the default literal or Nothing, and its body.
-    Private ReadOnly procedures As New Dictionary(Of String, KeyValuePair(Of List(Of KeyValuePair(Of String, String)), String))(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly procedures As New Dictionary(Of String, StoredProcedure)(StringComparer.OrdinalIgnoreCase)
+
+    Private Class StoredProcedure
+        ''' <summary>Each parameter's name and default literal (Nothing when it has none), in order.</summary>
+        Public ReadOnly Parameters As New List(Of KeyValuePair(Of String, String))
+        Public Body As String
+    End Class
 
     Public Sub New()
         cn.Open()
@@ -54,11 +59,11 @@ Public Class TSqlEngine
         SyncLock cn
             Dim m As Match = Regex.Match(sql, "^\s*CREATE\s+PROC(?:EDURE)?\s+(?:\[?dbo\]?\.)?\[?(\w+)\]?(.*?)\bAS\b(.*)$", Options)
             If m.Success Then
-                Dim parameters As New List(Of KeyValuePair(Of String, String))
+                Dim procedure As New StoredProcedure With {.Body = m.Groups(3).Value}
                 For Each p As Match In Regex.Matches(m.Groups(2).Value, "(@\w+)\s+\w+(?:\s*\([^)]*\))?(?:\s*=\s*(N?'(?:[^']|'')*'|[-\w.]+))?", Options)
-                    parameters.Add(New KeyValuePair(Of String, String)(p.Groups(1).Value, If(p.Groups(2).Success, p.Groups(2).Value, Nothing)))
+                    procedure.Parameters.Add(New KeyValuePair(Of String, String)(p.Groups(1).Value, If(p.Groups(2).Success, p.Groups(2).Value, Nothing)))
                 Next
-                procedures(m.Groups(1).Value) = New KeyValuePair(Of List(Of KeyValuePair(Of String, String)), String)(parameters, m.Groups(3).Value)
+                procedures(m.Groups(1).Value) = procedure
             Else
                 For Each statement As String In SplitStatements(sql)
                     ExecuteStatement(statement, args, results)
@@ -82,8 +87,8 @@ Public Class TSqlEngine
             Return ExecuteBatch(CStr(args(0).Value), values)
         End If
         If Not procedures.ContainsKey(name) Then Throw New TSqlException(2812, "Could not find stored procedure '" & name & "'.")
-        Dim procedure As KeyValuePair(Of List(Of KeyValuePair(Of String, String)), String) = procedures(name)
-        For Each parameter As KeyValuePair(Of String, String) In procedure.Key
+        Dim procedure As StoredProcedure = procedures(name)
+        For Each parameter As KeyValuePair(Of String, String) In procedure.Parameters
             Dim given As KeyValuePair(Of String, Object)() = args.Where(Function(a) a.Key.Equals(parameter.Key, StringComparison.OrdinalIgnoreCase)).ToArray
             If given.Length > 0 Then
                 values(parameter.Key) = given(0).Value
@@ -93,7 +98,7 @@ Public Class TSqlEngine
                 Throw New TSqlException(201, "Procedure or function '" & name & "' expects parameter '" & parameter.Key & "', which was not supplied.")
             End If
         Next
-        Return ExecuteBatch(procedure.Value, values)
+        Return ExecuteBatch(procedure.Body, values)
     End Function
 
     Private Sub ExecuteStatement(ByVal sql As String, ByVal args As IDictionary(Of String, Object), ByVal results As List(Of StatementResult))
