@@ -48,6 +48,8 @@ Public Class clsDB
         Catch exc As SqlClient.SqlException
             ' On a SQL error the function returns Nothing, and callers must check for it.
             Exit Function
+        Finally
+            scDb.Close()
         End Try
         Return ds
     End Function
@@ -99,13 +101,15 @@ Public Class clsDB
             da.Fill(ds, "tblProducts")
         Catch exc As SqlClient.SqlException
             Exit Function
+        Finally
+            scDb.Close()
         End Try
         Return ds
     End Function
 
     Public Function GetTreeData(ByVal aintUserID As Integer, ByVal aintProductID As Integer) As DataSet
         Dim scDb As SqlClient.SqlConnection = New SqlClient.SqlConnection
-        SetCnParam(scDb)
+        If Not SetCnParam(scDb) Then Exit Function
 
 
         Dim com As SqlClient.SqlCommand = New SqlClient.SqlCommand("sp_BuildTreeByFilter", scDb)
@@ -116,7 +120,6 @@ Public Class clsDB
         com.CommandType = CommandType.StoredProcedure
 
         Dim prm As SqlClient.SqlParameter = New SqlClient.SqlParameter
-        aintUserID = 1
         With prm
             .ParameterName = "@intUserID"
             .SqlDbType = SqlDbType.Int
@@ -156,6 +159,8 @@ Public Class clsDB
         Catch exc As SqlClient.SqlException
             MsgBox(exc.ToString, MsgBoxStyle.Exclamation)
             Exit Function
+        Finally
+            scDb.Close()
         End Try
         ' BuildAtomicDs, BuildTreeReportDs and BuildReport read dsTreeData, so GetTreeData must
         ' have run first. On a SQL error dsTreeData keeps its earlier value and Nothing is
@@ -166,7 +171,7 @@ Public Class clsDB
 
     Public Function GetProductId(ByVal aProductName As String) As Integer
         Dim cn As SqlClient.SqlConnection = New SqlClient.SqlConnection
-        SetCnParam(cn)
+        If Not SetCnParam(cn) Then Exit Function
         Dim da As SqlClient.SqlDataAdapter = New _
                 SqlClient.SqlDataAdapter("SELECT ProductID FROM tblProducts WHERE AssemblyName = @AssemblyName", cn)
         ' A null name is sent as an empty string.

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net.NetworkInformation
 Imports System.Text.RegularExpressions
 
 ''' <summary>The main window's jobs against the sample data in the SQL Server stand-in.</summary>
@@ -115,9 +116,29 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AFailedConnectionShowsInTheStatusBar()
+    Public Sub AFailedConnectionShowsInTheStatusBarAndEndsTheReport()
         gobjConfig("DB", "Password") = "wrong"
         gfMain.btnLoadProducts.PerformClick()
         Assert.Equal("Connecting to SQL server is unsuccess.", gfMain.stbar.Panels(0).Text)
+        gfMain.btnPreview.PerformClick()
+        Assert.Null(gColRepForms)
+    End Sub
+
+    <Fact>
+    Public Sub TreeDataIsBuiltUnderTheCallersUser()
+        Dim ds As DataSet = New clsDB().GetTreeData(2, 2)
+        Assert.Equal({2}, ds.Tables("tblResultProducts").Rows.Cast(Of DataRow).Select(Function(row) CInt(row("UserID"))))
+    End Sub
+
+    <Fact>
+    Public Sub ListingPartsAndReportsCloseTheirConnections()
+        Dim connected As Func(Of Integer) = Function() IPGlobalProperties.GetIPGlobalProperties.GetActiveTcpConnections.Count(Function(c) c.RemoteEndPoint.Port = Port AndAlso c.State = TcpState.Established)
+        Dim before As Integer = connected()
+        For i As Integer = 1 To 3
+            gfMain.btnLoadProducts.PerformClick()
+            gfMain.btnFilterParts.PerformClick()
+            gfMain.btnPreview.PerformClick()
+        Next
+        Assert.InRange(connected() - before, 0, 1)
     End Sub
 End Class
