@@ -112,7 +112,10 @@ Imports System.Windows.Forms
         ' The text starts after the image, then the offset, then a 2-pixel gap.
         rtConcu.X += nStartTextPosition + 2
         If Me.Enabled = False Then backColor = SystemColors.GrayText
-        e.Graphics.DrawString(Text, mFont, New SolidBrush(backColor), rtConcu, stringFormat)
+        Dim textBrush As SolidBrush = New SolidBrush(backColor)
+        e.Graphics.DrawString(Text, mFont, textBrush, rtConcu, stringFormat)
+        textBrush.Dispose()
+        stringFormat.Dispose()
 
     End Sub
 

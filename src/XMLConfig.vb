@@ -72,9 +72,9 @@ Public Class XMLConfig
             Next
 
         Catch ex As Exception
-            ' Any read failure, including a missing file, surfaces only as this message. The inner
-            ' exception is not kept.
-            Throw New Exception("Unable to load " & _XMLPath & ".")
+            ' Any read failure, including a missing file, surfaces as this message, with the cause
+            ' as its inner exception.
+            Throw New Exception("Unable to load " & _XMLPath & ".", ex)
         End Try
 
     End Sub
