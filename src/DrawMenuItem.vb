@@ -77,9 +77,8 @@ Imports System.Windows.Forms
 
     Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)
 
-        ' This is the text color, not a fill color.
-        Dim backColor As Color = SystemColors.MenuText
-        Dim rtConcu As RectangleF
+        Dim textColor As Color = SystemColors.MenuText
+        Dim rtText As RectangleF
         Dim fSelected As Boolean
         Dim stringFormat As StringFormat = New StringFormat
         stringFormat.HotkeyPrefix = Drawing.Text.HotkeyPrefix.Show
@@ -87,7 +86,7 @@ Imports System.Windows.Forms
         If (Not mImage Is Nothing) Then nImageWidth = mImage.Width
 
         Dim fX As Single = e.Bounds.Left + nImageWidth
-        rtConcu = New RectangleF(fX, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
+        rtText = New RectangleF(fX, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
 
         fSelected = ((e.State And DrawItemState.Selected) <> 0)
 
@@ -99,21 +98,21 @@ Imports System.Windows.Forms
         If (fSelected And Me.Enabled) Then
 
             e.DrawBackground()
-            backColor = SystemColors.HighlightText
+            textColor = SystemColors.HighlightText
 
         Else
 
-            e.Graphics.FillRectangle(SystemBrushes.Menu, rtConcu)
+            e.Graphics.FillRectangle(SystemBrushes.Menu, rtText)
 
         End If
 
         If (Not mImage Is Nothing) Then e.Graphics.DrawImageUnscaled(mImage, e.Bounds.Left, e.Bounds.Top)
 
         ' The text starts after the image, then the offset, then a 2-pixel gap.
-        rtConcu.X += nStartTextPosition + 2
-        If Me.Enabled = False Then backColor = SystemColors.GrayText
-        Dim textBrush As SolidBrush = New SolidBrush(backColor)
-        e.Graphics.DrawString(Text, mFont, textBrush, rtConcu, stringFormat)
+        rtText.X += nStartTextPosition + 2
+        If Me.Enabled = False Then textColor = SystemColors.GrayText
+        Dim textBrush As SolidBrush = New SolidBrush(textColor)
+        e.Graphics.DrawString(Text, mFont, textBrush, rtText, stringFormat)
         textBrush.Dispose()
         stringFormat.Dispose()
 

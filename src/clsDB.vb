@@ -6,14 +6,14 @@ Public Class clsDB
 #Region "Variables"
 
     Public dsTreeData As DataSet
-    Private dsRezult As DataSet
+    Private dsResult As DataSet
     Private mQuantity As Integer
-    Private mvarShowMesage As Boolean
+    Private mvarShowMessage As Boolean
 #End Region
 
 #Region "Public methods"
 
-    Public Function GetProducts(ByVal astrFiltr As String) As DataSet
+    Public Function GetProducts(ByVal astrFilter As String) As DataSet
 
         Dim scDb As SqlClient.SqlConnection = New SqlClient.SqlConnection
         SetCnParam(scDb)
@@ -27,7 +27,7 @@ Public Class clsDB
             .SqlDbType = SqlDbType.VarChar
             ' With an empty filter no value is set, so the procedure's own default for @strFilter
             ' applies.
-            If astrFiltr <> "" Then .Value = astrFiltr
+            If astrFilter <> "" Then .Value = astrFilter
         End With
         With com
             .Parameters.Add(prm)
@@ -54,7 +54,7 @@ Public Class clsDB
         Return ds
     End Function
 
-    Public Function GetAtomicParts(ByVal astrModel As String, ByVal astrFiltr As String) As DataSet
+    Public Function GetAtomicParts(ByVal astrModel As String, ByVal astrFilter As String) As DataSet
         Dim scDb As SqlClient.SqlConnection = New SqlClient.SqlConnection
         SetCnParam(scDb)
 
@@ -66,8 +66,8 @@ Public Class clsDB
         With prm
             .ParameterName = "@strFilter"
             .SqlDbType = SqlDbType.VarChar
-            If astrFiltr <> "" Then
-                .Value = astrFiltr
+            If astrFilter <> "" Then
+                .Value = astrFilter
             Else
                 .Value = DBNull.Value
             End If
@@ -149,8 +149,8 @@ Public Class clsDB
             da = New SqlClient.SqlDataAdapter(sql, scDb)
             da.Fill(ds, "tblResultProducts")
 
-            ' This ORDER BY and the one below set the order in which SearchVxod meets siblings,
-            ' and so their numbers in the tree report.
+            ' This ORDER BY and the one below set the order in which AddTreeBranch meets
+            ' siblings, and so their numbers in the tree report.
             da.SelectCommand.CommandText = "SELECT * FROM [tblResultSubAssm] WHERE [UserID] = '" & aintUserID & "' ORDER BY SubAssmName"
             da.Fill(ds, "tblResultSubAssm")
 
@@ -184,13 +184,13 @@ Public Class clsDB
             cn.Close()
         End If
 
-        Dim dw As DataTable = ds.Tables(0)
+        Dim dt As DataTable = ds.Tables(0)
         ds = Nothing
         da = Nothing
 
         ' Needs at least one matching row, otherwise Rows(0) throws. With duplicate names, the
         ' first row's ID is returned.
-        Return CInt(dw.Rows(0).Item(0))
+        Return CInt(dt.Rows(0).Item(0))
     End Function
 
     ''' <summary>
@@ -206,8 +206,8 @@ Public Class clsDB
         Dim i, SNO As Integer
         Dim ParentId, CurrId, Quantity As Integer
 
-        dsRezult = New DataSet
-        dtDst = dsRezult.Tables.Add("Parts")
+        dsResult = New DataSet
+        dtDst = dsResult.Tables.Add("Parts")
         With dtDst.Columns
             .Add("SNO")
             .Add("Description", Type.GetType("System.String"))
@@ -253,7 +253,7 @@ Public Class clsDB
                 End If
             End If
         Next
-        Return dsRezult
+        Return dsResult
     End Function
 
     ''' <summary>
@@ -263,9 +263,9 @@ Public Class clsDB
     Public Function BuildTreeReportDs(ByVal adsTreeData As DataSet) As DataSet
         If adsTreeData.Tables.Count = 0 Then Exit Function
 
-        dsRezult = New DataSet
+        dsResult = New DataSet
         Dim dt As DataTable
-        dt = dsRezult.Tables.Add("Parts")
+        dt = dsResult.Tables.Add("Parts")
         With dt.Columns
             .Add("SNO", Type.GetType("System.String"))
             .Add("Description", Type.GetType("System.String"))
@@ -277,8 +277,8 @@ Public Class clsDB
         ' The first product row is the root. Its ProductId is the ParentId of the top-level
         ' subassemblies and parts. With no product rows this throws.
         Dim Id As Integer = CInt(adsTreeData.Tables("tblResultProducts").Rows(0).Item("ProductId"))
-        SearchVxod(Id, "")
-        Return dsRezult
+        AddTreeBranch(Id, "")
+        Return dsResult
     End Function
 
 #End Region
@@ -296,7 +296,7 @@ Public Class clsDB
             If CInt(dsTreeData.Tables("tblResultSubAssm").Rows(i).Item("SubAssmId")) = aintParentId Then
                 ' Each matching row adds its own path, so a subassembly listed under several
                 ' parents sums all of its paths. A ParentType below 0 adds nothing. There is no
-                ' depth limit here, unlike SearchVxod.
+                ' depth limit here, unlike AddTreeBranch.
                 If CInt(dsTreeData.Tables("tblResultSubAssm").Rows(i).Item("ParentType")) = 0 Then
                     iQuantity = CInt(dsTreeData.Tables("tblResultSubAssm").Rows(i).Item("Quantity"))
                     mQuantity += iQuantity * aintQuantity
@@ -308,7 +308,7 @@ Public Class clsDB
         Next
     End Sub
 
-    Private Sub SearchVxod(ByVal aintCurrSubAssmId As Integer, ByVal aSNO As String, Optional ByVal aLevel As Integer = 1)
+    Private Sub AddTreeBranch(ByVal aintCurrSubAssmId As Integer, ByVal aSNO As String, Optional ByVal aLevel As Integer = 1)
         ' The limit of 30 levels stops a tree whose parent links form a cycle from recursing
         ' without end. Deeper rows are left out of the report.
         If aLevel > 30 Then Exit Sub  '' Prevention for endless loop
@@ -320,7 +320,7 @@ Public Class clsDB
         For i = 0 To dsTreeData.Tables("tblResultSubAssm").Rows.Count - 1
             dwSrc = dsTreeData.Tables("tblResultSubAssm").Rows(i)
             If CInt(dwSrc.Item("ParentId")) = aintCurrSubAssmId Then
-                dw = dsRezult.Tables("Parts").NewRow
+                dw = dsResult.Tables("Parts").NewRow
 
                 SNO += 1
                 ' Top-level calls pass an empty aSNO, so ".3" is cut to "3". Below that, parent
@@ -336,7 +336,7 @@ Public Class clsDB
                 ' BuildAtomicDs.
                 dw.Item("Quantity") = dwSrc.Item("Quantity")
 
-                dsRezult.Tables("Parts").Rows.Add(dw)
+                dsResult.Tables("Parts").Rows.Add(dw)
 
 
                 'dwSrc.Item("ParentId")        dwSrc.Item("ParentType") 
@@ -346,7 +346,7 @@ Public Class clsDB
 
                 ' Depth-first: every row of a subassembly's branch is added before its next
                 ' sibling, which keeps the report rows in tree order.
-                SearchVxod(h, S, aLevel + 1)
+                AddTreeBranch(h, S, aLevel + 1)
             End If
         Next
 
@@ -354,7 +354,7 @@ Public Class clsDB
         For i = 0 To dsTreeData.Tables("tblResultParts").Rows.Count - 1
             dwSrc = dsTreeData.Tables("tblResultParts").Rows(i)
             If CInt(dwSrc.Item("ParentId")) = aintCurrSubAssmId Then
-                dw = dsRezult.Tables("Parts").NewRow
+                dw = dsResult.Tables("Parts").NewRow
 
                 ' The same counter goes on after the subassemblies, so parts are numbered after
                 ' all child subassemblies of this parent.
@@ -368,13 +368,13 @@ Public Class clsDB
                 dw.Item("Revision") = dwSrc.Item("Revision")
                 dw.Item("Quantity") = dwSrc.Item("Quantity")
 
-                dsRezult.Tables("Parts").Rows.Add(dw)
+                dsResult.Tables("Parts").Rows.Add(dw)
             End If
         Next
     End Sub
 
     ''' <summary>
-    ''' Uses dsRezult from the last Build call. gintReportType must match the Build method that
+    ''' Uses dsResult from the last Build call. gintReportType must match the Build method that
     ''' filled it, and dsTreeData must hold at least one product row.
     ''' </summary>
     Public Sub BuildReport(ByVal aPreview As Boolean, ByVal aPrint As Boolean)
@@ -405,12 +405,12 @@ Public Class clsDB
         If gintReportType = ReportType.AtomicParts Then
             frm.Text = "Atomic Parts Report"
             Dim prt As New AtomicRpt
-            prt.SetDataSource(dsRezult.Tables("Parts"))
+            prt.SetDataSource(dsResult.Tables("Parts"))
             frm.rvwRpt.ReportSource = prt
         Else
             frm.Text = "Expanded Tree Reports"
             Dim AsmRep As New AsmReport
-            AsmRep.SetDataSource(dsRezult.Tables("Parts"))
+            AsmRep.SetDataSource(dsResult.Tables("Parts"))
 
             frm.rvwRpt.ReportSource = AsmRep
             frm.rvwRpt.Zoom(1)
@@ -502,14 +502,14 @@ Public Class clsTestDB
     ''' <summary>
     ''' Returns True only if the server opens, BOMFull exists and tblVersion has a row. A failed
     ''' connection always shows its message. The other failure dialogs appear only with
-    ''' ablnShowMesage, and the success dialog also needs ablnShowMesageIfSuccess.
+    ''' ablnShowMessage, and the success dialog also needs ablnShowMessageIfSuccess.
     ''' </summary>
     Public Function TestDb(ByVal astrServerName As String _
                         , ByVal astrUserName As String _
                         , ByVal astrPass As String _
-                        , ByVal astrTrustedConnection As Boolean _
-                        , Optional ByVal ablnShowMesage As Boolean = False _
-                        , Optional ByVal ablnShowMesageIfSuccess As Boolean = False _
+                        , ByVal ablnTrustedConnection As Boolean _
+                        , Optional ByVal ablnShowMessage As Boolean = False _
+                        , Optional ByVal ablnShowMessageIfSuccess As Boolean = False _
                         ) As Boolean
 
         Dim scDb As SqlClient.SqlConnection = New SqlClient.SqlConnection
@@ -523,7 +523,7 @@ Public Class clsTestDB
         Dim lstrVer As String
         Dim lstrTrustedConnection As String
 
-        If astrTrustedConnection = True Then
+        If ablnTrustedConnection = True Then
             lstrTrustedConnection = ";Integrated Security=true"
         Else : lstrTrustedConnection = ""
         End If
@@ -551,7 +551,7 @@ Public Class clsTestDB
         ' The batch always returns a single 1 or 0.
         lintCount = CType(objComm.ExecuteScalar, Integer)
         If lintCount = 0 Then
-            If ablnShowMesage Then
+            If ablnShowMessage Then
                 MessageBox.Show("Successfully connected to server." & ControlChars.NewLine & _
                                 "BomFull database is not found on server " & astrServerName & ControlChars.NewLine & ControlChars.NewLine & _
                                 "Please install BomFull database." & ControlChars.NewLine _
@@ -567,7 +567,7 @@ Public Class clsTestDB
         objComm.CommandText = lstrSQL
         objDataRead = objComm.ExecuteReader
         If objDataRead.HasRows = False Then
-            If ablnShowMesage Then
+            If ablnShowMessage Then
                 MessageBox.Show("Successfully connected to server." & ControlChars.NewLine & _
                                 "BomFull database is found on server " & astrServerName & ControlChars.NewLine & _
                                 "Current BomFull database version is not found." & ControlChars.NewLine _
@@ -590,8 +590,8 @@ Public Class clsTestDB
         ' Example: Major 2, Minor 1 and Revision 7 give "2.1.7".
         lstrVer = lstrMajor & "." & lstrMinor & "." & lstrRevision
         mvarUserDbVer = lstrVer
-        If ablnShowMesage Then
-            If ablnShowMesageIfSuccess Then
+        If ablnShowMessage Then
+            If ablnShowMessageIfSuccess Then
                 MessageBox.Show("Successfully connected to server." & ControlChars.NewLine & _
                                 "BomFull database is found on server " & astrServerName & ControlChars.NewLine & _
                                 "Current BomFull database version is " & lstrVer & ControlChars.NewLine _

@@ -41,7 +41,7 @@ Partial Class frmOptions
     Friend WithEvents chkTrusted As System.Windows.Forms.CheckBox
     Friend WithEvents btnTest As System.Windows.Forms.Button
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents MaxCountFrmRepoprts As System.Windows.Forms.NumericUpDown
+    Friend WithEvents MaxCountFrmReports As System.Windows.Forms.NumericUpDown
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -69,7 +69,7 @@ Partial Class frmOptions
         Me.chkTrusted = New System.Windows.Forms.CheckBox()
         Me.tpReports = New System.Windows.Forms.TabPage()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.MaxCountFrmRepoprts = New System.Windows.Forms.NumericUpDown()
+        Me.MaxCountFrmReports = New System.Windows.Forms.NumericUpDown()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.rbOpenRpNewW = New System.Windows.Forms.RadioButton()
         Me.rbOpenRpSameW = New System.Windows.Forms.RadioButton()
@@ -79,7 +79,7 @@ Partial Class frmOptions
         Me.tbTab.SuspendLayout()
         Me.tpDatabase.SuspendLayout()
         Me.tpReports.SuspendLayout()
-        CType(Me.MaxCountFrmRepoprts, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.MaxCountFrmReports, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBox3.SuspendLayout()
         Me.tpOther.SuspendLayout()
         Me.SuspendLayout()
@@ -258,7 +258,7 @@ Partial Class frmOptions
         'tpReports
         '
         Me.tpReports.Controls.Add(Me.Label7)
-        Me.tpReports.Controls.Add(Me.MaxCountFrmRepoprts)
+        Me.tpReports.Controls.Add(Me.MaxCountFrmReports)
         Me.tpReports.Controls.Add(Me.GroupBox3)
         Me.tpReports.ImageIndex = 2
         Me.tpReports.Location = New System.Drawing.Point(4, 23)
@@ -276,15 +276,15 @@ Partial Class frmOptions
         Me.Label7.Text = "Maximum quantity of report windows"
         Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
-        'MaxCountFrmRepoprts
+        'MaxCountFrmReports
         '
-        Me.MaxCountFrmRepoprts.Location = New System.Drawing.Point(245, 110)
-        Me.MaxCountFrmRepoprts.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
-        Me.MaxCountFrmRepoprts.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
-        Me.MaxCountFrmRepoprts.Name = "MaxCountFrmRepoprts"
-        Me.MaxCountFrmRepoprts.Size = New System.Drawing.Size(45, 20)
-        Me.MaxCountFrmRepoprts.TabIndex = 36
-        Me.MaxCountFrmRepoprts.Value = New Decimal(New Integer() {2, 0, 0, 0})
+        Me.MaxCountFrmReports.Location = New System.Drawing.Point(245, 110)
+        Me.MaxCountFrmReports.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
+        Me.MaxCountFrmReports.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.MaxCountFrmReports.Name = "MaxCountFrmReports"
+        Me.MaxCountFrmReports.Size = New System.Drawing.Size(45, 20)
+        Me.MaxCountFrmReports.TabIndex = 36
+        Me.MaxCountFrmReports.Value = New Decimal(New Integer() {2, 0, 0, 0})
         '
         'GroupBox3
         '
@@ -354,7 +354,7 @@ Partial Class frmOptions
         Me.tbTab.ResumeLayout(False)
         Me.tpDatabase.ResumeLayout(False)
         Me.tpReports.ResumeLayout(False)
-        CType(Me.MaxCountFrmRepoprts, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.MaxCountFrmReports, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBox3.ResumeLayout(False)
         Me.tpOther.ResumeLayout(False)
         Me.ResumeLayout(False)

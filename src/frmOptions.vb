@@ -14,7 +14,7 @@ Public Class frmOptions
         'Reports (open w/ same window)
         rbOpenRpSameW.Checked = True
         rbOpenRpNewW.Checked = Not rbOpenRpSameW.Checked
-        MaxCountFrmRepoprts.Value = 4
+        MaxCountFrmReports.Value = 4
         'other
         chkAutoLoadProducts.Checked = True
 
@@ -34,7 +34,7 @@ Public Class frmOptions
 
         gobjConfig("Other", "ReportInNewWindows") = rbOpenRpNewW.Checked.ToString
         'Max count forms with similar Reports 
-        gobjConfig("Other", "MaxCountFrmReport") = MaxCountFrmRepoprts.Value.ToString
+        gobjConfig("Other", "MaxCountFrmReport") = MaxCountFrmReports.Value.ToString
         'Other
         gobjConfig("Other", "AutoLoadProducts") = chkAutoLoadProducts.Checked.ToString
         'Save config
@@ -55,9 +55,9 @@ Public Class frmOptions
         rbOpenRpNewW.Checked = CBool(gobjConfig("Other", "ReportInNewWindows"))
         rbOpenRpSameW.Checked = Not rbOpenRpNewW.Checked
         'Max count forms with similar reports 
-        MaxCountFrmRepoprts.Value = CInt(gobjConfig("Other", "MaxCountFrmReport", "1"))
+        MaxCountFrmReports.Value = CInt(gobjConfig("Other", "MaxCountFrmReport", "1"))
         'Call this event function for disabling Label7 and
-        ' MaxCountFrmRepoprts fields
+        ' MaxCountFrmReports fields
         rbOpenRpNewW_CheckedChanged(Nothing, Nothing)
 
         'Other
@@ -127,18 +127,18 @@ Public Class frmOptions
     End Function
 
     Private Sub rbOpenRpNewW_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbOpenRpNewW.CheckedChanged
-        MaxCountFrmRepoprts.Enabled = rbOpenRpNewW.Checked
-        Label7.Enabled = MaxCountFrmRepoprts.Enabled
+        MaxCountFrmReports.Enabled = rbOpenRpNewW.Checked
+        Label7.Enabled = MaxCountFrmReports.Enabled
     End Sub
 
-    Private Sub MaxCountFrmRepoprts_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MaxCountFrmRepoprts.Validating
-        If MaxCountFrmRepoprts.Value > MaxCountFrmRepoprts.Maximum Then
+    Private Sub MaxCountFrmReports_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MaxCountFrmReports.Validating
+        If MaxCountFrmReports.Value > MaxCountFrmReports.Maximum Then
             e.Cancel = True
-            MaxCountFrmRepoprts.Select(0, MaxCountFrmRepoprts.Text.Length)
+            MaxCountFrmReports.Select(0, MaxCountFrmReports.Text.Length)
         End If
     End Sub
 
-    Private Sub MaxCountFrmRepoprts_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxCountFrmRepoprts.ValueChanged
+    Private Sub MaxCountFrmReports_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxCountFrmReports.ValueChanged
     End Sub
 
     Private Sub rbOpenRpSameW_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbOpenRpSameW.CheckedChanged
