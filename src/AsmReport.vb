@@ -22,8 +22,7 @@ Public Class CachedAsmReport
     ) As System.String _
     Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
 		' A Nothing key lets the report engine choose the cache key itself.
-		Dim key As System.String = Nothing
-		Return key
+		Return Nothing
 	End Function
 
 	Public Overridable Property IsCacheable() As System.Boolean _

@@ -23,8 +23,7 @@ Public Class CachedAtomicRpt
     ) As System.String _
     Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
 		' Returning Nothing leaves the cache key to the report engine.
-		Dim key As System.String = Nothing
-		Return key
+		Return Nothing
 	End Function
 
 	Public Overridable Property IsCacheable() As System.Boolean _

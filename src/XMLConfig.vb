@@ -63,14 +63,6 @@ Public Class XMLConfig
             'load XML
             _ds.ReadXml(_XMLPath, XmlReadMode.InferSchema)
 
-            'iterate
-            For TableCount As Integer = 0 To _ds.Tables.Count - 1
-                For RowCount As Integer = 0 To _ds.Tables(TableCount).Rows.Count - 1
-                    For ColumnCount As Integer = 0 To _ds.Tables(TableCount).Columns.Count - 1
-                    Next
-                Next
-            Next
-
         Catch ex As Exception
             ' Any read failure, including a missing file, surfaces as this message, with the cause
             ' as its inner exception.

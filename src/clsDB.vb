@@ -276,8 +276,7 @@ Public Class clsDB
 
         ' The first product row is the root. Its ProductId is the ParentId of the top-level
         ' subassemblies and parts. With no product rows this throws.
-        Dim Id As Integer = CInt(adsTreeData.Tables("tblResultProducts").Rows(0).Item("ProductId"))
-        AddTreeBranch(Id, "")
+        AddTreeBranch(CInt(adsTreeData.Tables("tblResultProducts").Rows(0).Item("ProductId")), "")
         Return dsResult
     End Function
 
@@ -342,11 +341,10 @@ Public Class clsDB
                 'dwSrc.Item("ParentId")        dwSrc.Item("ParentType") 
                 '                              0 - frame 
                 '                              1 - subassm 
-                Dim h As Integer = CInt(dwSrc.Item("SubAssmId"))
 
                 ' Depth-first: every row of a subassembly's branch is added before its next
                 ' sibling, which keeps the report rows in tree order.
-                AddTreeBranch(h, S, aLevel + 1)
+                AddTreeBranch(CInt(dwSrc.Item("SubAssmId")), S, aLevel + 1)
             End If
         Next
 
@@ -532,7 +530,7 @@ Public Class clsTestDB
         Try
             scDb.Open()
         Catch exc As SqlClient.SqlException
-            MessageBox.Show(exc.Message.ToString _
+            MessageBox.Show(exc.Message _
                             , Application.ProductName & "  Connection error." _
                             , MessageBoxButtons.OK _
                             , MessageBoxIcon.Warning _

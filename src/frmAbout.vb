@@ -9,7 +9,7 @@ Public Class frmAbout
         lblCpr.Text = "Copyright ® 1999-2005 Example Tools Ltd."
         ' The version shown comes from the assembly version at run time, not from the designer
         ' text.
-        lblVersion.Text = "Version   " + Application.ProductVersion.ToString
+        lblVersion.Text = "Version   " + Application.ProductVersion
     End Sub
 
     Private Sub llCompany_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llCompany.LinkClicked
